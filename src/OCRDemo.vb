@@ -49,7 +49,7 @@ Public Class OCRDemo
     Public Shared Sub OCR_GetResultData(ByVal Session As Integer, ByVal Buffer As StringBuilder)
     End Sub
     <DllImport("recoocr.dll", EntryPoint:="OCR_GetCharacterData", CharSet:=CharSet.Ansi)> _
-    Public Shared Sub OCR_GetCharacterData(ByVal Session As Integer, ByVal CharIndex As Integer, ByVal CharAlt As Integer, ByVal Buffer As String)
+    Public Shared Sub OCR_GetCharacterData(ByVal Session As Integer, ByVal CharIndex As Integer, ByVal CharAlt As Integer, ByVal Buffer As StringBuilder)
     End Sub
     ''' <summary>
     ''' The confidence is written back through the ByRef Integer.
