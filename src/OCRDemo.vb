@@ -55,7 +55,7 @@ Public Class OCRDemo
     ''' The confidence is written back through the ByRef Integer.
     ''' </summary>
     <DllImport("recoocr.dll", EntryPoint:="OCR_GetCharacterConfidence", CharSet:=CharSet.Ansi)> _
-    Public Shared Sub OCR_GetCharacterConfidence(ByVal Session As Integer, ByVal CharIndex As Integer, ByVal CharAlt As Integer, ByRef Buffer As Integer)
+    Public Shared Sub OCR_GetCharacterConfidence(ByVal Session As Integer, ByVal CharIndex As Integer, ByVal CharAlt As Integer, ByRef Confidence As Integer)
     End Sub
     ''' <summary>
     ''' The four ByRef Integers each receive one edge of the character's rectangle.
