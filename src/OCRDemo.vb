@@ -15,7 +15,7 @@ Public Class OCRDemo
     Public Shared Function OCR_Init(ByVal Name As String, ByVal Key As String) As Integer
     End Function
     ''' <summary>
-    ''' Likewise, nothing releases the session automatically; this call must be made explicitly.
+    ''' Nothing releases the session automatically; this call must be made explicitly.
     ''' </summary>
     <DllImport("recoocr.dll", EntryPoint:="OCR_Done", CharSet:=CharSet.Ansi)> _
     Public Shared Sub OCR_Done(ByVal Session As Integer)
